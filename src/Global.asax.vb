@@ -1,0 +1,7 @@
+Namespace ASP
+
+    Public Class GlobalParam
+        Inherits System.Web.HttpApplication
+    End Class
+
+End Namespace
