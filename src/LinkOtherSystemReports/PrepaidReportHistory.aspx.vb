@@ -111,7 +111,7 @@ Partial Public Class ReportPrepaid_PrepaidReportHistory
         If Session("LangID") Is Nothing Then
             Session("LangID") = 1
         End If
-        Dim strLangColumNameData As String = "lang" & Session("LangID").ToString
+        strLangColumnName = "lang" & Session("LangID").ToString
         dtLangData = GetLanguageDataTable(ralFolderPath, ralFileName, mainScreenID, 1)
     End Sub
 
