@@ -42,11 +42,7 @@ Public Class TestCards
 
     ' Runs an INSERT with its values as @p0, @p1, ... and returns the new row's id.
     Private Function Execute(ByVal objCnn As MySqlConnection, ByVal strSQL As String, ByVal ParamArray values() As Object) As Integer
-        Dim objCmd As New MySqlCommand(strSQL & "; SELECT LAST_INSERT_ID()", objCnn)
-        For i As Integer = 0 To values.Length - 1
-            objCmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return CInt(objCmd.ExecuteScalar())
+        Return New CDBUtil().List(strSQL & "; SELECT LAST_INSERT_ID()", objCnn, values).Rows(0)(0)
     End Function
 
 End Class
