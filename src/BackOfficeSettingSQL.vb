@@ -20,8 +20,8 @@ Namespace BackOfficeSettingSQL
 
     Public Class BackOfficeSettingWebUtil
 
-        ' The rows of one screen in a language file whose rows hold ScreenID, TextID and a column
-        ' a language (Lang1, Lang2, ...).
+        ' The rows of one screen in a language file whose rows hold ScreenID, TextID and a column for
+        ' each language (Lang1, Lang2, ...).
         Public Shared Function GetLanguageDataTable(ByVal strFolder As String, ByVal strFileName As String, ByVal intScreenID As Integer, ByVal intOption As Integer) As DataTable
             Dim dsLang As New DataSet
             dsLang.ReadXml(Path.Combine(strFolder, strFileName))
