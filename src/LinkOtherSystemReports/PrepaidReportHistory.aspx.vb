@@ -281,9 +281,8 @@ Partial Public Class ReportPrepaid_PrepaidReportHistory
 
         ' Example of a file name: PrepaidHistoryReport20210305_142500.xls.
         Dim strExportFileName As String = "PrepaidHistoryReport" & DateTime.Now.ToString("yyyyMMdd_HHmmss", invc) & ".xls"
-        ' The folder name LinkOtherSystemReports is removed from the upper-cased path. For
-        ' example, C:\APP\LINKOTHERSYSTEMREPORTS becomes C:\APP\STYLESHEET\admin.css.
-        Dim strStyleSheet As String = Replace(UCase(Path.GetDirectoryName(Request.ServerVariables("PATH_TRANSLATED"))), UCase("LinkOtherSystemReports"), "") & "StyleSheet\admin.css"
+        ' The stylesheet lies in the application's folder, e.g. C:\App\StyleSheet\admin.css.
+        Dim strStyleSheet As String = Path.Combine(Request.PhysicalApplicationPath, "StyleSheet", "admin.css")
         Dim strCharSet As String = GetExportCharSetWhenExportToExcel()
         Util.ExportData(Session("ReportResult"), strExportFileName, strStyleSheet, strCharSet, -1)
 
