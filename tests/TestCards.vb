@@ -6,7 +6,7 @@ Imports POSMySQL.POSControl
 ' 100, 50 and 7 and a refund of 30, Card3 a top-up of 40; Card1's history just outside those days
 ' must not count.
 Public Class TestCards
-    Public ReadOnly Tag As String = Now.ToString("MMddHHmmssfff")
+    Public ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 13)
     Public ReadOnly GroupID As Integer
     Public ReadOnly Card1 As String = Tag & "-1", Card2 As String = Tag & "-2", Card3 As String = Tag & "-3", Card4 As String = Tag & "-4"
     Public ReadOnly StartDate As New DateTime(Today.Year, 1, 10), EndDate As New DateTime(Today.Year, 1, 20)
