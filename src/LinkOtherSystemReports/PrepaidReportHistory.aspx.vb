@@ -179,7 +179,7 @@ Partial Public Class ReportPrepaid_PrepaidReportHistory
         Dim decFromPrepaidAmount As Decimal
         Dim decToPrepaidAmount As Decimal
         Dim intMaximumResult As Integer
-        Dim bReportUITypeIsNumberTime As Boolean
+        Dim bReportUITypeIsPrice As Boolean
         Dim dtmEndDate As DateTime
         Dim dtmStartDate As DateTime
 
@@ -249,14 +249,14 @@ Partial Public Class ReportPrepaid_PrepaidReportHistory
         End If
 
         ' This flag is true when the Price option is chosen.
-        bReportUITypeIsNumberTime = optDisplayAsPrice.Checked
+        bReportUITypeIsPrice = optDisplayAsPrice.Checked
 
         BOR = New POSBackOfficeReport.BackOfficeReport
         strPhyFolderPath = Util.GetLangPath(Request.PhysicalApplicationPath)
         ResultData.InnerHtml = BOR.Prepaid_SummaryOfHistoryReport(objCnn, GrayBGColor(), AdminBGColor(), Session("LangID"),
                                                                   cboMemberGroup.SelectedValue, dtmStartDate, dtmEndDate,
                                                                   strCardNo, decFromPrepaidAmount, decToPrepaidAmount,
-                                                                  chkDisplayZeroCurrentAmount.Checked, bReportUITypeIsNumberTime,
+                                                                  chkDisplayZeroCurrentAmount.Checked, bReportUITypeIsPrice,
                                                                   cboOrderBy.SelectedIndex, intMaximumResult,
                                                                   strPhyFolderPath, Session("StaffRole"))
         Dim strLangColumnNameData As String = "lang" & Session("LangID").ToString
