@@ -259,12 +259,11 @@ Partial Public Class ReportPrepaid_PrepaidReportHistory
                                                                   chkDisplayZeroCurrentAmount.Checked, bReportUITypeIsPrice,
                                                                   cboOrderBy.SelectedIndex, intMaximumResult,
                                                                   strPhyFolderPath, Session("StaffRole"))
-        Dim strLangColumnNameData As String = "lang" & Session("LangID").ToString
         dtmCurDate = GetServerCurrentDateTime(objDB, objCnn)
 
         ' This needs a third row in the default language table and a column named "lang" plus the
         ' LangID, e.g. "lang1".
-        CreateReportDate.InnerHtml = dtLangDefault.Rows(2)(strLangColumnNameData) & " " & dtmCurDate.ToString(FormatObject.FullDateTimeFormat, displayInvc)
+        CreateReportDate.InnerHtml = dtLangDefault.Rows(2)(strLangColumnName) & " " & dtmCurDate.ToString(FormatObject.FullDateTimeFormat, displayInvc)
 
         ' The export reads this stored HTML. It is not rebuilt, so exporting before a report has
         ' been generated produces an empty file.
